@@ -204,7 +204,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Sub CL_Change()
+    Sub CL_Change() Handles ComboBox1.SelectedIndexChanged
         CL = ComboBox1.SelectedIndex
         CLN = ComboBox1.Text
         TextBox12.Text = Str(CLM(CL))
@@ -220,24 +220,24 @@ Partial Public Class Form1
         CLcl2(CL) = Val(TextBox3.Text)
     End Sub
 
-    Sub Mip_Change()
+    Sub Mip_Change() Handles TextBox12.TextChanged
         CLM(CL) = Val(TextBox12.Text)
     End Sub
-    Sub Mde_Change()
+    Sub Mde_Change() Handles TextBox4.TextChanged
         CLde(CL) = Val(TextBox4.Text)
     End Sub
-    Sub Mi_Change()
+    Sub Mi_Change() Handles TextBox5.TextChanged
         CLi(CL) = Val(TextBox5.Text)
     End Sub
-    Sub Mcl1_Change()
+    Sub Mcl1_Change() Handles TextBox2.TextChanged
         CLcl1(CL) = Val(TextBox2.Text)
     End Sub
-    Sub Mcl2_Change()
+    Sub Mcl2_Change() Handles TextBox3.TextChanged
         CLcl2(CL) = Val(TextBox3.Text)
     End Sub
 
 
-    Sub Digest_Sites_Change()
+    Sub Digest_Sites_Change() Handles ComboBox2.SelectedIndexChanged
         ds = ComboBox2.Text
         nds = Len(ds)
         If ComboBox2.SelectedIndex = 5 Then
@@ -251,7 +251,7 @@ Partial Public Class Form1
             dsa(ii) = Mid(ds, ii, 1)
         Next ii
     End Sub
-    Sub Digest_Sites_Text_Change()
+    Sub Digest_Sites_Text_Change() Handles ComboBox2.Leave
 
         ComboBox2.Text = UCase(ComboBox2.Text)
         ds = ComboBox2.Text
@@ -264,7 +264,7 @@ Partial Public Class Form1
         Next ii
     End Sub
 
-    Sub CLSites_Change()
+    Sub CLSites_Change() Handles ComboBox3.SelectedIndexChanged
         cls = ComboBox3.Text
         ncls = Len(cls)
         ReDim clsa(ncls)
@@ -272,7 +272,7 @@ Partial Public Class Form1
             clsa(ii) = Mid(cls, ii, 1)
         Next ii
     End Sub
-    Sub CLSites_Text_Change()
+    Sub CLSites_Text_Change() Handles ComboBox3.Leave
 
         ComboBox3.Text = UCase(ComboBox3.Text)
         cls = ComboBox3.Text
@@ -285,28 +285,28 @@ Partial Public Class Form1
         Next ii
     End Sub
 
-    Sub NMDS_Change()
+    Sub NMDS_Change() Handles ComboBox4.SelectedIndexChanged
         nmds = ComboBox4.SelectedIndex
         nmdss = ""
         If ComboBox4.SelectedIndex = 5 Then nmdss = "all"
     End Sub
-    Sub NMDS_Text_Change()
+    Sub NMDS_Text_Change() Handles ComboBox4.TextChanged
         nmds = Val(ComboBox4.Text)
     End Sub
-    Sub Systematic_Error_Change()
+    Sub Systematic_Error_Change() Handles TextBox1.TextChanged
         se = Val(TextBox1.Text)
     End Sub
 
-    Sub Mass_Tolerance_Change()
+    Sub Mass_Tolerance_Change() Handles ComboBox5.TextChanged
         mt = Val(ComboBox5.Text)
     End Sub
-    Sub Mass_Tolerance_Choice_Change()
+    Sub Mass_Tolerance_Choice_Change() Handles ComboBox5.SelectedIndexChanged
         mt = Val(ComboBox5.Text)
     End Sub
-    Sub Precursor_Mass_Tolerance_Change()
+    Sub Precursor_Mass_Tolerance_Change() Handles ComboBox6.TextChanged
         pt = Val(ComboBox6.Text)
     End Sub
-    Sub Precursor_Mass_Tolerance_Choice_Change()
+    Sub Precursor_Mass_Tolerance_Choice_Change() Handles ComboBox6.SelectedIndexChanged
         pt = Val(ComboBox6.Text)
     End Sub
     Sub Fragments_Mass_Tolerance_Change() Handles ComboBox7.TextChanged
@@ -315,21 +315,21 @@ Partial Public Class Form1
     Sub Fragments_Mass_Tolerance_Choice_Change() Handles ComboBox7.SelectedIndexChanged
         frt = Val(ComboBox7.Text)
     End Sub
-    Sub RT_Tolerance_Change()
+    Sub RT_Tolerance_Change() Handles ComboBox8.TextChanged
         rtt = Val(ComboBox8.Text)
     End Sub
-    Sub RT_Tolerance_Choice_Change()
+    Sub RT_Tolerance_Choice_Change() Handles ComboBox8.SelectedIndexChanged
         rtt = Val(ComboBox8.Text)
     End Sub
 
-    Sub Number_CLCL_for_output_Change()
+    Sub Number_CLCL_for_output_Change() Handles ComboBox9.TextChanged
         nclclmin = Val(ComboBox9.Text)
     End Sub
-    Sub Number_CLCL_for_output_Choice_Change()
+    Sub Number_CLCL_for_output_Choice_Change() Handles ComboBox9.SelectedIndexChanged
         nclclmin = Val(ComboBox9.Text)
     End Sub
 
-    Sub Update_sequences()
+    Sub Update_sequences() Handles Button2.Click
         Dim Sequences, Sequencesd As String
         Dim aa As String
 
