@@ -344,7 +344,7 @@ Partial Public Class Form1
         Else
             Sequencesd = ">"
             For ii = i1 + 1 To Len(Sequences)
-                If Mid(Sequences, ii, 1) <> Chr(13) Then
+                If Mid(Sequences, ii, 1) <> Chr(10) Then
                     Sequencesd = Sequencesd + Mid(Sequences, ii, 1)
                 Else
                     Sequencesd = Sequencesd + Environment.NewLine
@@ -363,7 +363,7 @@ Partial Public Class Form1
                 i1 = i
                 Sequencesd = Sequencesd + Environment.NewLine + ">"
                 For ii = i1 + 1 To Len(Sequences)
-                    If Mid(Sequences, ii, 1) <> Chr(13) Then
+                    If Mid(Sequences, ii, 1) <> Chr(10) Then
                         Sequencesd = Sequencesd + Mid(Sequences, ii, 1)
                     Else
                         Sequencesd = Sequencesd + Environment.NewLine
@@ -391,7 +391,7 @@ Partial Public Class Form1
                 ReDim Preserve pns(npr)
                 i1 = i
                 For ii = i1 + 1 To Len(Sequencesd)
-                    If Mid(Sequencesd, ii, 1) = Chr(13) Then Exit For
+                    If Mid(Sequencesd, ii, 1) = Chr(10) Then Exit For
                 Next
                 i = ii
             End If
@@ -422,7 +422,7 @@ Partial Public Class Form1
                 i1 = i
 
                 For ii = i1 + 1 To Len(Sequencesd)
-                    If Mid(Sequencesd, ii, 1) <> Chr(13) Then
+                    If Mid(Sequencesd, ii, 1) <> Chr(10) Then
                         pns(k) = pns(k) + Mid(Sequencesd, ii, 1)
                     Else
                         Exit For
