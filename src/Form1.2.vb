@@ -544,7 +544,7 @@ Partial Public Class Form1
                 line = LineInput(1)
                 nl = nl + 1
                 pm(np) = Val(Mid(line, 9))
-                pi(np) = Val(sl(1))
+                pi(np) = Val(Mid(line, InStr(line, " ") + 1))
 
                 line = LineInput(1)
                 nl = nl + 1
