@@ -47,7 +47,7 @@ Partial Public Class Form1
         sl1 = Split(sl(11), "-")
         q = Val(sl1(0))
         p = Val(sl1(1)) - q + 1
-
+        r2 = Val(sl(13))
         sl1 = Split(sl(14), "-")
         q2 = Val(sl1(0))
         p2 = Val(sl1(1)) - q2 + 1
@@ -447,7 +447,8 @@ Partial Public Class Form1
 
             'draw graph
             Dim Font1 As New System.Drawing.Font("Courier New", 8.25)
-            Dim gr As Graphics = CF.CreateGraphics
+            CF.BackgroundImage = New Bitmap(CF.Width, CF.Height)
+            Dim gr As Graphics = Graphics.FromImage(CF.BackgroundImage)
             With gr
                 .DrawLine(Pens.Black, xs, ys + 400, xs + 600, ys + 400)
             End With
