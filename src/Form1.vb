@@ -300,7 +300,7 @@ Partial Public Class Form1
         'Label19
         '
         Me.Label19.AutoSize = True
-        Me.Label19.Location = New System.Drawing.Point(133, 576)
+        Me.Label19.Location = New System.Drawing.Point(126, 576)
         Me.Label19.Name = "Label19"
         Me.Label19.Text = "Calc. mass"
         '
@@ -314,7 +314,7 @@ Partial Public Class Form1
         'Label20
         '
         Me.Label20.AutoSize = True
-        Me.Label20.Location = New System.Drawing.Point(217, 576)
+        Me.Label20.Location = New System.Drawing.Point(210, 576)
         Me.Label20.Name = "Label20"
         Me.Label20.Text = "Error"
         '
@@ -356,7 +356,7 @@ Partial Public Class Form1
         'Label26
         '
         Me.Label26.AutoSize = True
-        Me.Label26.Location = New System.Drawing.Point(130, 384)
+        Me.Label26.Location = New System.Drawing.Point(140, 384)
         Me.Label26.Name = "Label26"
         Me.Label26.Text = "Residues"
         '
@@ -440,7 +440,7 @@ Partial Public Class Form1
         'Label37
         '
         Me.Label37.AutoSize = True
-        Me.Label37.Location = New System.Drawing.Point(301, 576)
+        Me.Label37.Location = New System.Drawing.Point(266, 576)
         Me.Label37.Name = "Label37"
         Me.Label37.Text = "Peptides 1, 2, 3: (flank) sequence (flank)  protein  start-end;  % fragments  % intensity  cleavage ions"
         '
