@@ -110,19 +110,19 @@ Public NotInheritable Class FormDriver
     ''' <summary>Types the text into the box, then leaves it for Button1, as a person does.</summary>
     Public Sub Type(ByVal name As String, ByVal text As String)
         Dim box As Control = Find(Of Control)(name)
-        Ui(Sub()
-               box.Select()
-               box.Text = text
-               Form.Controls.Find("Button1", True)(0).Select()
-           End Sub)
+        Edit(box, Sub() box.Text = text)
     End Sub
 
     ''' <summary>Chooses the item from the box's list, then leaves the box.</summary>
     Public Sub Choose(ByVal name As String, ByVal item As String)
         Dim box As ComboBox = Find(Of ComboBox)(name)
+        Edit(box, Sub() box.SelectedItem = item)
+    End Sub
+
+    Private Sub Edit(ByVal box As Control, ByVal change As Action)
         Ui(Sub()
                box.Select()
-               box.SelectedItem = item
+               change()
                Form.Controls.Find("Button1", True)(0).Select()
            End Sub)
     End Sub

@@ -1,0 +1,59 @@
+Public Class RuleTests
+
+    Private Shared Function Loaded() As FormDriver
+        Dim d As New FormDriver()
+        d.Click("Button3", d.WriteFile("seq.txt", Sequences))
+        d.Click("Button4", d.WriteFile("dx.txt", DXList))
+        d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(0, vbLf)))
+        Return d
+    End Function
+
+    ''' <summary>The number of peptides that Run reports, less the three entries it always adds.</summary>
+    Private Shared Function Peptides(ByVal d As FormDriver) As Integer
+        d.Messages.Clear()
+        d.Click("Button1")
+        Return CInt(Val(d.Messages(0))) - 3
+    End Function
+
+    <Fact>
+    Public Sub MissedCleavagesAreCountedUpToOrExactly()
+        Using d As FormDriver = Loaded()
+            d.Choose("ComboBox2", "KR")
+            d.Choose("ComboBox4", "0")
+            Dim none As Integer = Peptides(d)
+            d.Choose("ComboBox4", "1")
+            Dim upToOne As Integer = Peptides(d)
+            d.Ui(Sub() d.Find(Of CheckBox)("CheckBox3").Checked = False)
+            Dim exactlyOne As Integer = Peptides(d)
+            Assert.InRange(none, 1, upToOne - 1)
+            Assert.Equal(upToOne, none + exactlyOne)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LeastCleavageIonsHideRowsWithFewer()
+        Using d As FormDriver = Loaded()
+            ' The linked row has two cleavage ions, flags 1 and 5.
+            d.Choose("ComboBox9", "2")
+            d.Click("Button1")
+            Assert.Contains(d.Rows(d.Find(Of ListBox)("ListBox1")), Function(r) r.EndsWith(LinkedRow & LinkedScores))
+            d.Choose("ComboBox9", "3")
+            d.Click("Button1")
+            Assert.DoesNotContain(d.Rows(d.Find(Of ListBox)("ListBox1")), Function(r) r.Contains(LinkedRow))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeadEndBoxKeepsOnlyDeadEndFirstPartners()
+        Using d As FormDriver = Loaded()
+            d.Ui(Sub() d.Find(Of CheckBox)("CheckBox1").Checked = True)
+            d.Click("Button1")
+            ' The first peptide of each result row, after its ppm error.
+            Dim firsts As List(Of String) = d.Rows(d.Find(Of ListBox)("ListBox1")).Where(Function(r) r.Contains(" ppm (")).
+                Select(Function(r) r.Split({" ppm "}, StringSplitOptions.None)(1).Split(" "c)(0)).ToList()
+            Assert.NotEmpty(firsts)
+            Assert.All(firsts, Sub(f) Assert.Contains(f, {"(-)O(-)", "(-)n(-)"}))
+        End Using
+    End Sub
+
+End Class
