@@ -1,13 +1,5 @@
 Public Class RuleTests
 
-    Private Shared Function Loaded() As FormDriver
-        Dim d As New FormDriver()
-        d.Click("Button3", d.WriteFile("seq.txt", Sequences))
-        d.Click("Button4", d.WriteFile("dx.txt", DXList))
-        d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(0, vbLf)))
-        Return d
-    End Function
-
     ''' <summary>The number of peptides that Run reports, less the three entries it always adds.</summary>
     Private Shared Function Peptides(ByVal d As FormDriver) As Integer
         d.Messages.Clear()
@@ -17,7 +9,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub MissedCleavagesAreCountedUpToOrExactly()
-        Using d As FormDriver = Loaded()
+        Using d As FormDriver = Loaded(Mgf(0, vbLf))
             d.Choose("ComboBox2", "KR")
             d.Choose("ComboBox4", "0")
             Dim none As Integer = Peptides(d)
@@ -32,7 +24,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub LeastCleavageIonsHideRowsWithFewer()
-        Using d As FormDriver = Loaded()
+        Using d As FormDriver = Loaded(Mgf(0, vbLf))
             ' The linked row has two cleavage ions, flags 1 and 5.
             d.Choose("ComboBox9", "2")
             d.Click("Button1")
@@ -45,7 +37,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub DeadEndBoxKeepsOnlyDeadEndFirstPartners()
-        Using d As FormDriver = Loaded()
+        Using d As FormDriver = Loaded(Mgf(0, vbLf))
             d.Ui(Sub() d.Find(Of CheckBox)("CheckBox1").Checked = True)
             d.Click("Button1")
             ' The first peptide of each result row, after its ppm error.

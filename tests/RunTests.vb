@@ -13,11 +13,7 @@ Public Class RunTests
 
     <Fact>
     Public Sub RunListsTheLinkedTripleAndWritesItToAFile()
-        Using d As New FormDriver()
-            d.Click("Button3", d.WriteFile("seq.txt", Sequences))
-            Dim dx As String = d.WriteFile("dx.txt", DXList)
-            d.Click("Button4", dx)
-            d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(0, vbLf)))
+        Using d As FormDriver = Loaded(Mgf(0, vbLf))
             d.Ui(Sub() d.Find(Of CheckBox)("CheckBox4").Checked = True)
             d.Click("Button1")
             Dim rows As List(Of String) = d.Rows(d.Find(Of ListBox)("ListBox1"))
@@ -50,10 +46,7 @@ Public Class RunTests
     <InlineData(vbLf)>
     <InlineData(vbCrLf)>
     Public Sub SpectraAreReadFromTheirOwnLines(ByVal lineEnd As String)
-        Using d As New FormDriver()
-            d.Click("Button3", d.WriteFile("seq.txt", Sequences))
-            d.Click("Button4", d.WriteFile("dx.txt", DXList))
-            d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(6, lineEnd)))
+        Using d As FormDriver = Loaded(Mgf(6, lineEnd))
             d.Click("Button1")
             Dim list As ListBox = d.Find(Of ListBox)("ListBox1")
             Dim row As Integer = d.Rows(list).FindIndex(Function(r) r.StartsWith("2  2030.80  ") AndAlso r.EndsWith(LinkedRow & LinkedScores))

@@ -35,6 +35,15 @@ Public Module TestData
     ''' </summary>
     Public Const LinkedScores As String = "  13  80 1...1..."
 
+    ''' <summary>Form1 with the sequences, the DX list and the given MGF file loaded, in that order.</summary>
+    Public Function Loaded(ByVal spectra As String) As FormDriver
+        Dim d As New FormDriver()
+        d.Click("Button3", d.WriteFile("seq.txt", Sequences))
+        d.Click("Button4", d.WriteFile("dx.txt", DXList))
+        d.Click("Button5", d.WriteFile("spectra.mgf", spectra))
+        Return d
+    End Function
+
     ''' <summary>
     ''' An MGF file whose last spectrum is that of the linked triple at charge 2 and 1200 s, after
     ''' the given number of other spectra of twelve peaks each, with the given line end.

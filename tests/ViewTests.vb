@@ -2,10 +2,7 @@ Public Class ViewTests
 
     <Fact>
     Public Sub SpectrumViewShowsTheRowsPeptidesSpectrumAndPlot()
-        Using d As New FormDriver()
-            d.Click("Button3", d.WriteFile("seq.txt", Sequences))
-            d.Click("Button4", d.WriteFile("dx.txt", DXList))
-            d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(0, vbLf)))
+        Using d As FormDriver = Loaded(Mgf(0, vbLf))
             d.Click("Button1")
             ' Run's last step was on protein 2, which holds the heaviest peptide with two sites.
             Assert.Equal(2, d.Field("r2"))
