@@ -4,6 +4,7 @@ Partial Public Class Form1
     Private Function Find_MSMS_L() As Boolean
         Dim FmL As Boolean = False
         MSMS_L_Found = False
+        nclcl = 0
         ReDim clclm(4)
         pn = 0
         Dim ptm As Double

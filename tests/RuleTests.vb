@@ -25,10 +25,15 @@ Public Class RuleTests
     <Fact>
     Public Sub LeastCleavageIonsHideRowsWithFewer()
         Using d As FormDriver = Loaded(Mgf(0, vbLf))
-            ' The linked row has two cleavage ions, flags 1 and 5.
+            ' The linked row has two cleavage ions, flags 1 and 5; with sites KR it is the last
+            ' triple scored before the DX line that has no spectrum.
+            d.Choose("ComboBox2", "KR")
             d.Choose("ComboBox9", "2")
             d.Click("Button1")
-            Assert.Contains(d.Rows(d.Find(Of ListBox)("ListBox1")), Function(r) r.EndsWith(LinkedRow & LinkedScores))
+            Dim rows As List(Of String) = d.Rows(d.Find(Of ListBox)("ListBox1"))
+            Assert.Contains(rows, Function(r) r.EndsWith(LinkedRow & LinkedScores))
+            ' The row at 30 min has no spectrum and so no cleavage ions of its own.
+            Assert.DoesNotContain(rows, Function(r) r.StartsWith("3  2030.80  "))
             d.Choose("ComboBox9", "3")
             d.Click("Button1")
             Assert.DoesNotContain(d.Rows(d.Find(Of ListBox)("ListBox1")), Function(r) r.Contains(LinkedRow))
