@@ -169,7 +169,7 @@ Partial Public Class Form1
             n = Int((mass - CLM(CL) - H2O) / 57.0#) + 1
             masst = mass / 1000000.0# * mt
             nm = 0
-            For ip = 1 To npep
+            For ip = 0 To npep - 1
                 i = pepi(ip)
                 j = pepj(ip)
                 k = pepk(ip)
@@ -222,11 +222,12 @@ Partial Public Class Form1
                             End If
                         Next i6
 300:                Next i5
-200:                If nm = 0 Then
-                    Else : nmm = nmm + 1
-                    End If
+200:
                 End If
             Next ip
+            If nm = 0 Then
+            Else : nmm = nmm + 1
+            End If
             ListBox1.Items.Add(Format(ii, "#####") & "" & vbTab & Format(mdx(ii), "######.00") & "" & vbTab & "Number of matches by mass: " & Str(nm))
         Next ii
         ListBox1.Items.Add("End time: " & TimeString)
@@ -241,7 +242,7 @@ Partial Public Class Form1
             n = Int((mass - CLM(CL) - H2O) / 57.0#) + 1
             masst = mass / 1000000.0# * mt
             nm = 0
-            For ip = 1 To npep
+            For ip = 0 To npep - 1
                 i = pepi(ip)
                 j = pepj(ip)
                 k = pepk(ip)
@@ -295,11 +296,12 @@ Partial Public Class Form1
                             End If
                         Next i6
 1200:               Next i5
-1100:               If nm = 0 Then
-                    Else : nmm = nmm + 1
-                    End If
+1100:
                 End If
             Next ip
+            If nm = 0 Then
+            Else : nmm = nmm + 1
+            End If
         Next ii
         ListBox1.Items.Add("check is completed")
         ListBox1.Items.Add(Str(nmm) & " masses were matched")

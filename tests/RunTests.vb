@@ -21,6 +21,9 @@ Public Class RunTests
             Assert.Contains(rows, Function(r) r.StartsWith("2  2030.80  ") AndAlso r.EndsWith(LinkedRow & LinkedScores))
             ' At 30 min there is no spectrum, so the row has no scores.
             Assert.Contains(rows, Function(r) r.StartsWith("3  2030.80  ") AndAlso r.EndsWith(LinkedRow))
+            ' Two DX masses, lines 2 and 3, have matches: each is counted once.
+            Assert.Contains("Number of masses matched:  2", d.Messages)
+            Assert.Contains(" 2 masses were matched", rows)
             Assert.Equal("Total list is written to file: " & d.Folder & "/dx_DXMSMS.txt", d.Messages.Last())
             ' The file row starts with the DX line, and gives the fragment score without the division by
             ' the charge, 4 / 16 * 100 = 25, each flag, and their count.
