@@ -543,7 +543,7 @@ Partial Public Class Form1
 
                 line = LineInput(1)
                 nl = nl + 1
-                pm(np) = Val(Mid(line, 9))
+                pm(np) = Val(Split(Mid(line, 9))(0))
                 pi(np) = Val(Mid(line, InStr(line, " ") + 1))
 
                 line = LineInput(1)

@@ -37,7 +37,9 @@ Public Class RunTests
     <Fact>
     Public Sub MgfFileLoadsBeforeTheOtherFiles()
         Using d As New FormDriver()
-            d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(0, vbLf)))
+            ' PEPMASS with one decimal, 3.9 ppm off at charge 2, and its intensity after a space.
+            d.Choose("ComboBox6", "10")
+            d.Click("Button5", d.WriteFile("spectra.mgf", Mgf(0, vbLf).Replace("PEPMASS=1015.90488", "PEPMASS=1015.9")))
             d.Click("Button3", d.WriteFile("seq.txt", Sequences))
             d.Click("Button4", d.WriteFile("dx.txt", DXList))
             d.Click("Button1")
