@@ -11,6 +11,7 @@ Partial Public Class Form1
         Dim ListBox9 As New ListBox 'MGF file spectrum
         Dim ListBox1R As New ListBox 'list peptides vs fragments
         line = ListBox1.SelectedItem
+        If line = "" Then Exit Sub
         Dim xs, ys As Integer
         xs = 20
         ys = 20
@@ -35,6 +36,8 @@ Partial Public Class Form1
             MsgBox("MSMS spectrum is not found.")
             Exit Sub
         End If
+        ' Rows that are not results, such as a peptide or a mass's count, have fewer fields.
+        If UBound(sl) < 14 Then MsgBox("MSMS spectrum is not found.") : Exit Sub
         ii = Val(sl(0))
         ppms = sl(4) 'delta mass in ppm
         k = Val(sl(7)) ' pointer to protein

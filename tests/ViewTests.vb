@@ -8,6 +8,9 @@ Public Class ViewTests
             Assert.Equal(2, d.Field("r2"))
             Dim list As ListBox = d.Find(Of ListBox)("ListBox1")
             Dim rows As List(Of String) = d.Rows(list)
+            ' With no row selected there is nothing to show.
+            d.Click("Button6")
+            Assert.Empty(d.OtherWindows())
             d.Ui(Sub() list.SelectedIndex = rows.FindIndex(Function(r) r.StartsWith("2  2030.80  ") AndAlso r.EndsWith(LinkedRow & LinkedScores)))
             d.Click("Button6")
 
@@ -27,6 +30,10 @@ Public Class ViewTests
             d.Ui(Sub() list.SelectedIndex = rows.FindIndex(Function(r) r.StartsWith("3  2030.80  ")))
             d.Click("Button6")
             Assert.Equal("MSMS spectrum is not found.", d.Messages.Last())
+            ' A row that is not a result, such as a mass's count of matches.
+            d.Ui(Sub() list.SelectedIndex = rows.FindIndex(Function(r) r.StartsWith("2" & vbTab)))
+            d.Click("Button6")
+            Assert.Equal(2, d.Messages.Where(Function(m) m = "MSMS spectrum is not found.").Count())
         End Using
     End Sub
 
