@@ -263,6 +263,7 @@ Partial Public Class Form1
                         ' masses. Peptide 2 columns therefore start at 48 whether or not peptide 1
                         ' has a fragment on this row.
                         dd = Space(16 * 3)
+                        d3colb = 0 : d3c1colb = 0 : d3coly = 0 : d3c1coly = 0
                     End If
                     If i5 < p Then
                         'Peptide 2b
@@ -289,6 +290,7 @@ Partial Public Class Form1
                         dd7 = "    b" & dd5 & pr(r).prseq(q - 1 + i5) & sb3 & sb3c & "  y" & dd6 & pr(r).prseq(q + i5) & sy3 & sy3c
                     Else
                         dd7 = Space(16 * 4)
+                        db1 = 0 : db2 = 0 : d3y1 = 0 : d3y2 = 0
                     End If
                     PPline = dd & dd7
                     RichTextBox9.AppendText(PPline & vbNewLine)

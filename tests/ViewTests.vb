@@ -37,4 +37,17 @@ Public Class ViewTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TableRowsPastTheShorterPeptideMatchNoPeaks()
+        ' The peak that fits nothing becomes AGCR's b3 at charge 1, A + G + C + H.
+        Using d As FormDriver = Loaded(Mgf(0, vbLf).Replace("200.00000 100", "232.07560 100"))
+            d.Click("Button1")
+            Dim list As ListBox = d.Find(Of ListBox)("ListBox1")
+            d.Ui(Sub() list.SelectedIndex = d.Rows(list).FindIndex(Function(r) r.StartsWith("2  2030.80  ") AndAlso r.Contains(LinkedRow)))
+            d.Click("Button6")
+            ' AGCR has fragments up to b3; the table's rows 4 and 5 are SPCDEK's alone.
+            Assert.Equal("1b3+1", CType(d.Field("frmms"), String())(2))
+        End Using
+    End Sub
+
 End Class
