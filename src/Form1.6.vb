@@ -369,6 +369,8 @@ Partial Public Class Form1
                 y2 = y + 400 - fri(i1) * 400 / maxfri
                 Graf1.DrawLine(Pens.Black, xx, y1, xx1, y2)
             Next i1
+            Graf1.Dispose()
+            Fnt3.Dispose()
 
         End If
     End Sub

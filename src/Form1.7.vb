@@ -120,8 +120,9 @@ Partial Public Class Form1
                 Dim dPPx As Integer 'beginning position of text PPline, for ref below 
                 ' dPPx is the text length after the line just added, so these offsets count back
                 ' from its end. The trailing line break counts as one character in the
-                ' RichTextBox, and each mass prints as 7 characters such as 1234.56. That puts -17
-                ' and -9 on the last two fields; a mass of 10000 or more shifts them.
+                ' RichTextBox, and each mass prints as 7 characters such as 1234.56 after two
+                ' spaces. -18 and -9 select the last two fields, each with a space before it; a
+                ' mass of 10000 or more shifts them.
                 dPPx = RichTextBox9.TextLength
                 If CLcl1(CL) <> 0 Then
                     For i2 = 1 To nfr 'for each peak
@@ -129,7 +130,7 @@ Partial Public Class Form1
                         ' frmt(i2). A later match overwrites frmms(i2), so the label drawn on the
                         ' plot is the last match in loop order.
                         If Math.Abs(m1clcl1 - frm(i2)) < frmt(i2) Then ' peak matched
-                            RichTextBox9.Select(dPPx - 17, 8)
+                            RichTextBox9.Select(dPPx - 18, 8)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
                             frmms(i2) = "1clcl1+" & Trim(Str(i4))
                         End If
@@ -158,7 +159,7 @@ Partial Public Class Form1
                 If CLcl1(CL) <> 0 Then
                     For i2 = 1 To nfr 'for each peak
                         If Math.Abs(m2clcl1 - frm(i2)) < frmt(i2) Then ' peak matched
-                            RichTextBox9.Select(dPPx - 17, 8)
+                            RichTextBox9.Select(dPPx - 18, 8)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
                             frmms(i2) = "2clcl1+" & Trim(Str(i4))
                         End If
@@ -188,13 +189,13 @@ Partial Public Class Form1
                 PPline = PPline & "  " & Format((m31clcl1), "######.00") & "  " & Format((m31clcl2), "######.00")
                 PPline = PPline & "  " & Format((m32clcl1), "######.00") & "  " & Format((m32clcl2), "######.00")
                 RichTextBox9.AppendText(PPline & vbNewLine)
-                ' The four mass fields on this line sit at -33, -25, -17 and -9 from its end, on
-                ' the same 7-character layout.
+                ' The four mass fields on this line are selected at -36, -27, -18 and -9 from its
+                ' end, on the same 9-character layout.
                 dPPx = RichTextBox9.TextLength
                 If CLcl1(CL) <> 0 Then
                     For i2 = 1 To nfr 'for each peak
                         If Math.Abs(m31clcl1 - frm(i2)) < frmt(i2) Then ' peak matched
-                            RichTextBox9.Select(dPPx - 33, 8)
+                            RichTextBox9.Select(dPPx - 36, 8)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
                             ' Only these peptide-3 matches set frmm, which decides red drawing in
                             ' the plot; the other match blocks here only set the label text in
@@ -203,13 +204,13 @@ Partial Public Class Form1
                             frmms(i2) = "31clcl1+" & Trim(Str(i4))
                         End If
                         If Math.Abs(m31clcl2 - frm(i2)) < frmt(i2) Then ' peak matched
-                            RichTextBox9.Select(dPPx - 25, 8)
+                            RichTextBox9.Select(dPPx - 27, 8)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
                             frmm(i2) = True
                             frmms(i2) = "31clcl2+" & Trim(Str(i4))
                         End If
                         If Math.Abs(m32clcl1 - frm(i2)) < frmt(i2) Then ' peak matched
-                            RichTextBox9.Select(dPPx - 17, 8)
+                            RichTextBox9.Select(dPPx - 18, 8)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
                             frmm(i2) = True
                             frmms(i2) = "32clcl1+" & Trim(Str(i4))
@@ -354,6 +355,7 @@ Partial Public Class Form1
                 'Peptide 3b 
                 'Peptide 3c
                 RichTextBox9.AppendText("" & vbNewLine)
+                dPPx = RichTextBox9.TextLength
                 For i3 = 1 To p2 - 1
                     ' b3, y3 and the peptide-3 cl arrays are read at indexes 1 to p2 - 1 as +1
                     ' values and brought to charge i4 by the same rule.
@@ -412,36 +414,36 @@ Partial Public Class Form1
                         If Math.Abs(b32clc(i3) - frm(i2)) < frmt(i2) Then ' peak matched
                             RichTextBox9.Select(dPPx + 24, 9)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
-                            frmms(i2) = "32bcl" & Trim(Str(i - i3)) & "+" & Trim(Str(i4))
+                            frmms(i2) = "32bcl" & Trim(Str(i3)) & "+" & Trim(Str(i4))
                         End If
 
                         If Math.Abs(b312clc(i3) - frm(i2)) < frmt(i2) Then ' peak matched
                             RichTextBox9.Select(dPPx + 33, 9)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
-                            frmms(i2) = "312bcl" & Trim(Str(i - i3)) & "+" & Trim(Str(i4))
+                            frmms(i2) = "312bcl" & Trim(Str(i3)) & "+" & Trim(Str(i4))
                         End If
 
                         If Math.Abs(y3c(i3) - frm(i2)) < frmt(i2) Then ' peak matched
                             RichTextBox9.Select(dPPx + 49, 9)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
-                            frmms(i2) = "3y" & Trim(Str(i5)) & "+" & Trim(Str(i4))
+                            frmms(i2) = "3y" & Trim(Str(p2 - i3)) & "+" & Trim(Str(i4))
                         End If
                         If Math.Abs(y31clc(i3) - frm(i2)) < frmt(i2) Then ' peak matched
                             RichTextBox9.Select(dPPx + 58, 9)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
-                            frmms(i2) = "31ycl" & Trim(Str(i3)) & "+" & Trim(Str(i4))
+                            frmms(i2) = "31ycl" & Trim(Str(p2 - i3)) & "+" & Trim(Str(i4))
                         End If
 
                         If Math.Abs(y32clc(i3) - frm(i2)) < frmt(i2) Then ' peak matched
                             RichTextBox9.Select(dPPx + 67, 9)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
-                            frmms(i2) = "32ycl" & Trim(Str(p - i3)) & "+" & Trim(Str(i4))
+                            frmms(i2) = "32ycl" & Trim(Str(p2 - i3)) & "+" & Trim(Str(i4))
                         End If
 
                         If Math.Abs(y312clc(i3) - frm(i2)) < frmt(i2) Then ' peak matched
                             RichTextBox9.Select(dPPx + 76, 9)
                             RichTextBox9.SelectionColor = System.Drawing.Color.Red
-                            frmms(i2) = "312ycl" & Trim(Str(p - i3)) & "+" & Trim(Str(i4))
+                            frmms(i2) = "312ycl" & Trim(Str(p2 - i3)) & "+" & Trim(Str(i4))
                         End If
 
                     Next
@@ -494,6 +496,8 @@ Partial Public Class Form1
                     gr.DrawLine(Pens.Black, fx1, fy1, fx2, fy2)
                 End If
             Next
+            gr.Dispose()
+            Font1.Dispose()
         Else
             MsgBox("MSMS spectrum is not found.")
             Exit Sub
