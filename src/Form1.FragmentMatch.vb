@@ -1,9 +1,6 @@
 Imports System.Math
-Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
-
-    'Re_Fragments_Match_L - class variables
 
     ''' <summary>
     ''' Scores one triple of linked peptides against the observed peaks. It reads (k, j, i), (r, q,
@@ -21,7 +18,6 @@ Partial Public Class Form1
         ReDim y1c(i), b1c(i), b1clc(i), y1clc(i)
         ReDim y2c(p), b2c(p), b2clc(p), y2clc(p)
         ReDim y3c(p2), b3c(p2), b31clc(p2), y31clc(p2), b32clc(p2), y32clc(p2), b312clc(p2), y312clc(p2)
-        'Re_Fragments_Match_L - Part 1
         'Fragments 
         '*****************************************
         '*****************************************
