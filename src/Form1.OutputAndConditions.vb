@@ -112,7 +112,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Function CLS_Condition() As Boolean
         CLS_Condition = False
-        Dim a3, a4, a5 As Integer
+        Dim a3, a4 As Integer
         If cls = "all" Then
             CLS_Condition = True : Exit Function
         End If
@@ -134,7 +134,7 @@ Partial Public Class Form1
         CLSN_Condition = False
         Dim n1 As Integer
         If CheckBox5.CheckState = CheckState.Checked Then n1 = 1 Else n1 = 0
-        Dim a6, a7, a8 As Integer
+        Dim a7 As Integer
         Dim C_C As Integer = 0
         For i1 = 1 To ncls
             For a7 = 1 To i - 1 + n1
@@ -154,7 +154,6 @@ Partial Public Class Form1
         DS_Condition = False
         Dim NTERM As Boolean = False
         Dim CTERM As Boolean = False
-        Dim a3, a4, a5 As Integer
         If ds = "all" Then DS_Condition = True : Exit Function
         If k > npr - 3 Then DS_Condition = True : Exit Function
         If pr(k).prseq(j - 1) = "-" Then NTERM = True
@@ -175,7 +174,7 @@ Partial Public Class Form1
         If ComboBox4.SelectedIndex = 5 Then NMDS_Condition = True : Exit Function
         If nmdss = "all" Then NMDS_Condition = True : Exit Function
         nnmds = 0
-        Dim a3, a4, a5 As Integer
+        Dim a3 As Integer
         For i1 = 1 To nds
             For a3 = 1 To i - 1
                 If pr(k).prseq(j - 1 + a3) = dsa(i1) Then nnmds += 1

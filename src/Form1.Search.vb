@@ -312,7 +312,6 @@ Partial Public Class Form1
     Private Sub Show_MSMS()
         Dim f1 As New Form ' Create the form
         Dim ListBox As New ListBox ' Create the ListBox
-        Dim ListBox1 As New ListBox
 
         Dim x, y As Integer
         y = 20

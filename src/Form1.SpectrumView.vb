@@ -9,7 +9,6 @@ Partial Public Class Form1
     Private Sub drawR(ByVal sender As System.Object, ByVal e1 As System.EventArgs) Handles Button6.Click
         Dim CF As New System.Windows.Forms.Form
         Dim ListBox9 As New ListBox 'MGF file spectrum
-        Dim ListBox1R As New ListBox 'list peptides vs fragments
         line = ListBox1.SelectedItem
         If line = "" Then Exit Sub
         Dim xs, ys As Integer
