@@ -2,7 +2,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Function Find_MSMS_L() As Boolean
-        Dim FmL As Boolean = False
         MSMS_L_Found = False
         nclcl = 0
         ReDim clclm(4)
@@ -14,7 +13,7 @@ Partial Public Class Form1
         For i2 = 1 To np
             If Math.Abs(mdx(ii) - p1(i2)) < ptm Then
                 If Math.Abs(rtdx(ii) - rt(i2)) < rtt Then
-                    pn = i2 : FmL = True : MSMS_L_Found = True
+                    pn = i2 : MSMS_L_Found = True
                 End If
             End If
         Next
@@ -48,7 +47,7 @@ Partial Public Class Form1
                 tfri += fri(i1)
             Next
         End If
-        Return FmL
+        Return MSMS_L_Found
     End Function
 
 End Class

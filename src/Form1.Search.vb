@@ -61,14 +61,14 @@ Partial Public Class Form1
         npep = 0
         Dim cn As New List(Of Long)
         ' The loop stops at npr - 3, so the three appended entries stay out of the sorted list.
-        For c3 = 1 To CLng(npr - 3)
-            For c2 = 1 To CLng(nmax)
-                For c1 = 1 To CLng(nr(CInt(c3)) - c2 + 1)
+        For c3 = 1 To npr - 3
+            For c2 = 1 To nmax
+                For c1 = 1 To nr(c3) - c2 + 1
                     ' The condition functions take no arguments, so i, j and k are set to the
                     ' current candidate first.
-                    i = CInt(c2)
-                    j = CInt(c1)
-                    k = CInt(c3)
+                    i = c2
+                    j = c1
+                    k = c3
                     If DS_Condition() Then
                         If NMDS_Condition() Then
                             If CLS_Condition() Then
@@ -79,7 +79,7 @@ Partial Public Class Form1
                                     ' stay under 100, and start and protein under 10000, or the
                                     ' fields run into each other. The mass must stay below about
                                     ' 9223, or the multiply by 1e10 overflows Long.
-                                    u = CLng(Int(pr(c3).prpm(c2, c1) * 100000.0#))
+                                    u = Int(pr(c3).prpm(c2, c1) * 100000.0#)
                                     u = u * 10000000000L
                                     u = u + c2 * 100000000
                                     u = u + c1 * 10000
@@ -116,12 +116,11 @@ Partial Public Class Form1
             ' 0.00001.
             u = cn(i1 - 3) \ 10000000000L
             pml(i1) = u / 100000.0#
-            u = cn(i1 - 3) \ 10000000000L
-            pepi(i1) = CInt((cn(i1 - 3) - u * 10000000000L) \ 100000000L)
+            pepi(i1) = (cn(i1 - 3) - u * 10000000000L) \ 100000000L
             u = cn(i1 - 3) \ 100000000L
-            pepj(i1) = CInt((cn(i1 - 3) - u * 100000000L) \ 10000L)
+            pepj(i1) = (cn(i1 - 3) - u * 100000000L) \ 10000L
             u = cn(i1 - 3) \ 10000L
-            pepk(i1) = CInt(cn(i1 - 3) - u * 10000L)
+            pepk(i1) = cn(i1 - 3) - u * 10000L
         Next i1
         MsgBox(Str(npep) & " satisfying conditions peptides of length up to " & Str(nmax))
         ListBox1.Items.Add(Str(npep) & " satisfying conditions peptides.")
