@@ -24,11 +24,11 @@ Partial Public Class Form1
         For i3 = 1 To i - 1
             'The first protein has charge 1 and corresponds to peptide
             'Ion (B) Pr1= N-term., Ion (Y) Pr1= C-term.
-            'Ion (bcl)
+            'Ion (b)
             b1(i3) = pr(k).prpm(i3, j) + H '+(H/1) When z = 1
-            'Ion (ycl)
+            'Ion (y)
             y1(i3) = pr(k).prpm(i, j) - (pr(k).prpm(i - i3, j)) + H3O '+(H/1) When z =  1
-            'bcl - chlorinated fragment
+            'bcl - fragment cross-linked to peptide 2
             b1cl(i3) = pr(k).prpm(i3, j) + H + CLM(CL) + pr(r).prpm(p, q) + H + H2O ' +(H/1) When z =  1
             'ycl 
             y1cl(i3) = pr(k).prpm(i, j) - (pr(k).prpm(i - i3, j)) + H3O + CLM(CL) + pr(r).prpm(p, q) + H3O '+(H/1) When z = 1
@@ -36,13 +36,13 @@ Partial Public Class Form1
         '*******************
         For i3 = 1 To p - 1
             'Ion (B) Pr2= N-term., Ion (Y) Pr2= C-term.
-            'Ion (bcl)
+            'Ion (b)
             b2(i3) = pr(r).prpm(i3, q) + H
-            'Ion (ycl)
+            'Ion (y)
             y2(i3) = pr(r).prpm(p, q) - (pr(r).prpm(p - i3, q)) + H3O
-            'bcl - chlorinated fragment
+            'bcl - fragment cross-linked to peptide 1
             b2cl(i3) = pr(r).prpm(i3, q) + H + CLM(CL) + pr(k).prpm(i, j) + H + H2O
-            'ycl - chlorinated fragment
+            'ycl - fragment cross-linked to peptide 1
             y2cl(i3) = pr(r).prpm(p, q) - (pr(r).prpm(p - i3, q)) + H3O + CLM(CL) + pr(k).prpm(i, j) + H3O
         Next i3
         '*******************
@@ -52,20 +52,20 @@ Partial Public Class Form1
             b3(i3) = pr(r2).prpm(i3, q2) + H '+(H/1) When z =  1
             'Ion (y3)
             y3(i3) = pr(r2).prpm(p2, q2) - (pr(r2).prpm(p2 - i3, q2)) + H3O '+(H/1) When z = 1
-            'b3cl3 - chlorinated fragment (+Cl-)
+            'b31cl - fragment cross-linked to peptide 1
             b31cl(i3) = pr(r2).prpm(i3, q2) + H + CLM(CL) + pr(k).prpm(i, j) + H + H2O ' +(H/1) When z =  1
-            'y3cl3 
+            'y31cl
             y31cl(i3) = pr(r2).prpm(p2, q2) - (pr(r2).prpm(p2 - i3, q2)) + H3O + CLM(CL) + pr(k).prpm(i, j) + H3O '+(H/1) When z =  1
             '********		
-            'b3cl3 - chlorinated fragment (+Cl-)
+            'b32cl - fragment cross-linked to peptide 2
             b32cl(i3) = pr(r2).prpm(i3, q2) + H + CLM(CL) + pr(r).prpm(p, q) + H + H2O '+(H/1) When z = 1
-            'y3cl3
+            'y32cl
             y32cl(i3) = pr(r2).prpm(p2, q2) - (pr(r2).prpm(p2 - i3, q2)) + H3O + CLM(CL) + pr(r).prpm(p, q) + H3O '+(H/1) When z =  1
             '*******************
-            'b3cl3 - *double chlorinated fragment (+Cl-)
+            'b312cl - fragment cross-linked to peptides 1 and 2
             b312cl(i3) = pr(r2).prpm(i3, q2) + H + CLM(CL) + pr(k).prpm(i, j) + H + H2O _
                            + CLM(CL) + pr(r).prpm(p, q) + H + H2O ' +(H/1) When z = 1
-            'y3cl3
+            'y312cl
             y312cl(i3) = pr(r2).prpm(p2, q2) - (pr(r2).prpm(p2 - i3, q2)) + H3O + CLM(CL) + pr(k).prpm(i, j) + H3O _
                            + CLM(CL) + pr(r).prpm(p, q) + H3O ' +(H/1) When z = 1
         Next i3
