@@ -7,10 +7,7 @@ Partial Public Class Form1
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Finally makes the base Dispose run even if disposing the component container throws.
         Try
-            ' Managed components are released only on an explicit Dispose; when disposing is False
-            ' the call comes from the finalizer, and those objects are left alone.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
@@ -621,10 +618,6 @@ Partial Public Class Form1
 
     End Sub
 
-    ''' <summary>
-    ''' Controls are declared WithEvents so Handles clauses can bind their events. Renaming one here
-    ''' also means updating the designer code that creates it.
-    ''' </summary>
     Friend WithEvents Button3 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Label27 As System.Windows.Forms.Label
@@ -692,15 +685,8 @@ Partial Public Class Form1
     Friend WithEvents ComboBox9 As System.Windows.Forms.ComboBox
     Friend WithEvents Label37 As System.Windows.Forms.Label
 
-    ''' <summary>
-    ''' Arrays declared without a bound stay Nothing until they are given a size with ReDim.
-    ''' </summary>
     Dim mdx(), rtdx(), pml() As Double
     Dim nr() As Integer
-    ''' <summary>
-    ''' VB bounds are upper indices, so a(300) has 301 elements and each CL array has 101 (0 to
-    ''' 100).
-    ''' </summary>
     Dim a(300), CLM(100), CLcl1(100), CLcl2(100), CLcli(100), CLde(100), CLi(100) As Double
     Dim clsa(), dsa(), prsa(), upsa() As Char
     Dim clprs(), pns(), ldx(), sl(), frmms() As String
@@ -711,27 +697,13 @@ Partial Public Class Form1
     Dim c, cls, ds, prs, ups, s, s4, ppms As String
     Dim mass, cmass, cmassh, cmassmax, cmasshmax, masst, rtt, mt, frt, pt, dxfrt, clprt, se, maxfri, tfri, fic, m1clcl1, m1clcl2, m2clcl1, m2clcl2 As Double
     Dim MSMS_L_Found As Boolean
-    ''' <summary>
-    ''' clclm(4) holds five flags, at indices 0 to 4.
-    ''' </summary>
     Dim frmm(), clclm(4) As Boolean
 
-    ''' <summary>
-    ''' Fields declared without an As clause are typed Object, because type inference applies only
-    ''' to locals. These constants therefore hold boxed Doubles, and arithmetic on them is
-    ''' late-bound.
-    ''' </summary>
     Dim H = 1.00783
     Dim H2O = 18.01057
-    ''' <summary>
-    ''' H3O is about H2O + H: 18.01057 + 1.00783 = 19.01840.
-    ''' </summary>
     Dim H3O = 19.01839
     Dim start As Date
 
-    ''' <summary>
-    ''' Each of these arrays has six slots, indices 0 to 5.
-    ''' </summary>
     Dim DXU(5), DXCde(5), DXCi(5), MLde(5), MLip(5), MLi(5), cDXU, cDXCde, cDXCi, cMLde, cMLip, cMLi As Double
     Dim CL As Integer
     Dim CLN As String
@@ -747,10 +719,6 @@ Partial Public Class Form1
     Dim y1(), y2(), b1(), b2(), b1cl(), b2cl(), y1cl(), y2cl() As Double
     Dim y1c(), y2c(), b1c(), b2c(), b1clc(), b2clc(), y1clc(), y2clc() As Double
     Dim y3(), b3(), b31cl(), y31cl(), b32cl(), y32cl() As Double
-    ''' <summary>
-    ''' Field initializers run before the constructor, when p2 is still 0. These arrays therefore
-    ''' start with one element, index 0.
-    ''' </summary>
     Dim b312cl() As Double = New Double(p2) {}
     Dim y312cl() As Double = New Double(p2) {}
     Dim y3c(), b3c(), b31clc(), y31clc(), b32clc(), y32clc(), mcl, m31clcl1, m31clcl2, m32clcl1, m32clcl2 As Double
