@@ -144,7 +144,7 @@ Partial Public Class Form1
         CLM(4) = 338.97455
         CLM(5) = 652.22885
         CLM(6) = 264.04845
-        CLM(7) = -19.01839
+        CLM(7) = -H3O
         CLM(8) = 508.08899
         CLM(9) = -3.02158
 
@@ -159,16 +159,16 @@ Partial Public Class Form1
         CLde(8) = 0
         CLde(9) = -15.99492
 
-        CLi(0) = -18.01057
-        CLi(1) = -18.01057
-        CLi(2) = -18.01057
-        CLi(3) = -18.01057
-        CLi(4) = -18.01057
-        CLi(5) = -18.01057
-        CLi(6) = -18.01057
-        CLi(7) = -18.01057
-        CLi(8) = -18.01057
-        CLi(9) = -18.01057
+        CLi(0) = -H2O
+        CLi(1) = -H2O
+        CLi(2) = -H2O
+        CLi(3) = -H2O
+        CLi(4) = -H2O
+        CLi(5) = -H2O
+        CLi(6) = -H2O
+        CLi(7) = -H2O
+        CLi(8) = -H2O
+        CLi(9) = -H2O
 
         CLcl1(0) = 0
         CLcl1(1) = 87.99829
