@@ -156,7 +156,7 @@ Partial Public Class Form1
             End If
         Next i7
         MsgBox(Str(npm) & " peptides with 2 CL sites")
-        Dim masse, max_diff, dmassesi As Double
+        Dim masse, min_mass, dmassesi As Double
         Dim b, b1, ip As Integer
         nmm = 0
         For ii = 1 To ndx
@@ -192,7 +192,7 @@ Partial Public Class Form1
                         masse = pml(i5)
                         ' The window for the partner mass is from cmass - masst - pml(i5) up to
                         ' cmass + masst - pml(i5).
-                        max_diff = cmass - masst - masse
+                        min_mass = cmass - masst - masse
                         masse = cmass + masst - masse
                         ' This jumps past every remaining i5 value, not just this one, so it
                         ' relies on pml rising with i5.
@@ -202,11 +202,11 @@ Partial Public Class Form1
                         For i6 = a1 To 1 Step -1
                             dmassesi = pml(i6)
                             ' Entries above the window are passed over. The first entry below
-                            ' max_diff ends the scan, and a1 goes back to b1 for the next i5.
+                            ' min_mass ends the scan, and a1 goes back to b1 for the next i5.
                             If dmassesi < masse Then
                                 a1 = i6
                                 b = 0
-                                If dmassesi > max_diff Then
+                                If dmassesi > min_mass Then
                                     If b = 0 Then
                                         b1 = a1
                                     End If
@@ -258,7 +258,7 @@ Partial Public Class Form1
 1000:               b1 = a1
                     For i5 = i5start To i5end
                         masse = pml(i5)
-                        max_diff = cmass - masst - masse
+                        min_mass = cmass - masst - masse
                         masse = cmass + masst - masse
                         If pml(i5) > masse Then GoTo 1100
                         For i6 = a1 To 1 Step -1
@@ -266,7 +266,7 @@ Partial Public Class Form1
                             If dmassesi < masse Then
                                 a1 = i6
                                 b = 0
-                                If dmassesi > max_diff Then
+                                If dmassesi > min_mass Then
                                     If b = 0 Then
                                         b1 = a1
                                     End If
