@@ -499,10 +499,7 @@ Partial Public Class Form1
             Font1.Dispose()
         Else
             MsgBox("MSMS spectrum is not found.")
-            Exit Sub
         End If
-
-        Exit Sub
     End Sub
 
 End Class
