@@ -9,7 +9,7 @@ Partial Public Class Form1
         Dim ptm As Double
         ' Tolerance is in ppm of the mass: mass 500 with pt 10 gives 0.005.
         ptm = mdx(ii) * pt / 1000000.0
-        ' Every peak is tested, so when several match, pn keeps the last one.
+        ' Every spectrum is tested, so when several match, pn keeps the last one.
         For i2 = 1 To np
             If Math.Abs(mdx(ii) - p1(i2)) < ptm Then
                 If Math.Abs(rtdx(ii) - rt(i2)) < rtt Then

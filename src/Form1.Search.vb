@@ -11,7 +11,7 @@ Partial Public Class Form1
         CL_Change()
         ListBox1.Items.Clear()
 
-        ' The output name replaces the last four characters of filename2. Example: data.mgf
+        ' The output name replaces the last four characters of filename2. Example: data.txt
         ' becomes data_DXMSMS.txt. File 1 stays open until the end of Run.
         If CheckBox4.CheckState = CheckState.Checked Then FileOpen(1, Mid(filename2, 1, Len(filename2) - 4) & "_DXMSMS.txt", OpenMode.Output)
         'make masses
